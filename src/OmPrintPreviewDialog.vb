@@ -91,7 +91,10 @@ Public Class OmPrintPreviewDialog
                 Exit Sub
             End If
             'プリントしないとPrintPage などのイベントが発生しない
+            Dim previewController As PrintController = InternalDoc.PrintController
+            InternalDoc.PrintController = New StandardPrintController
             InternalDoc.Print()
+            InternalDoc.PrintController = previewController
         End With
     End Sub
     Private Sub tsbClose_Click(ByVal sender As System.Object, _
