@@ -148,15 +148,13 @@ Public Class OmPrintPreviewDialogTests
         Dim folder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim before = If(Directory.Exists(folder), Directory.GetFiles(folder), {})
         Answering(Sub(f) Press(f, "OK"), Sub() Strip.Items("tsbPrint").PerformClick())
-        Dim pdf As String = Nothing
+        Dim pages = 0
         For i = 1 To 60
-            pdf = If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf").Except(before).FirstOrDefault(), Nothing)
-            If pdf IsNot Nothing Then Exit For
+            Dim pdf = If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf").Except(before).FirstOrDefault(), Nothing)
+            If pdf IsNot Nothing Then pages = Text.RegularExpressions.Regex.Matches(File.ReadAllText(pdf), "/Type\s*/Page\b").Count
+            If pages = 3 Then Exit For
             Threading.Thread.Sleep(500)
         Next
-        Assert.NotNull(pdf)
-        Threading.Thread.Sleep(1000)
-        Dim pages = Text.RegularExpressions.Regex.Matches(File.ReadAllText(pdf), "/Type\s*/Page\b").Count
         Assert.Equal(3, pages)
 
         ' The preview still renders afterwards, with no error shown.
