@@ -31,11 +31,8 @@ Public Class OmPrintPreviewDialog
             .Alignment = ToolStripItemAlignment.Right
         End With
         '既存のアイテムに追加
-        Dim i As Integer
-        For i = 0 To (ToolStripMain.Items.Count - 1)
-            ToolStripMain.Items.AddRange(New ToolStripItem() _
-                             {ToolStripMain.Items(i), pageBoxHost, lblPageNum})
-        Next
+        ToolStripMain.Items.AddRange(New ToolStripItem() _
+                         {pageBoxHost, lblPageNum})
 
         With tscZoom
             .Items.AddRange(New Object() {"400%", "200%", "100%", "75%", "50%", "25%", "Auto", "Width", "Length"})
