@@ -107,20 +107,14 @@ Public Class OmPrintPreviewDialog
     End Sub
     Private Sub tscZoom_SelectedIndexChanged(ByVal sender As System.Object, _
                 ByVal e As System.EventArgs) Handles tscZoom.SelectedIndexChanged
-        Dim s As String = New String("")
+        Dim s As String
         Dim height, width As Integer
-        Dim ratioY, ratioX, zoom As Double
 
-        zoom = 0
-        ratioY = 0
-        ratioX = 0
         height = PrintPreviewMain.Document.DefaultPageSettings.PaperSize.Height
         width = PrintPreviewMain.Document.DefaultPageSettings.PaperSize.Width
         Dim intHeight As Integer = PrintPreviewMain.ClientSize.Height
         Dim intWidth As Integer = PrintPreviewMain.ClientSize.Width
 
-        ratioY = CDbl(height / width)
-        ratioX = CDbl(intHeight / intWidth)
         Dim cb As ToolStripComboBox = CType(sender, ToolStripComboBox)
         s = cb.Text
         Select Case s
@@ -129,15 +123,12 @@ Public Class OmPrintPreviewDialog
             Case "Width"
                 ' Integer "/" yields a Double here, so nothing truncates. A paper width of 850 in
                 ' a 425 pixel wide control gives a zoom of 0.5.
-                zoom = CDbl(intWidth / width)
-                PrintPreviewMain.Zoom = zoom
+                PrintPreviewMain.Zoom = intWidth / width
             Case "Length"
-                zoom = CDbl(intHeight / height)
-                PrintPreviewMain.Zoom = zoom
+                PrintPreviewMain.Zoom = intHeight / height
             Case Else
                 ' Strips the trailing "%" and scales, so "75%" gives 0.75.
-                zoom = CDbl(s.Remove(s.Length - 1, 1)) / 100
-                PrintPreviewMain.Zoom = zoom
+                PrintPreviewMain.Zoom = CDbl(s.Remove(s.Length - 1, 1)) / 100
         End Select
     End Sub
     ''' <summary>
